@@ -899,6 +899,8 @@ Public Class cDX
             MaleSky(dreher, droher, OldMode)
         End If
         MYDEVICE.BeginScene()
+        ' Sprites, and with them all text, draw only from here to EndeSynchronisation.
+        TheSprite.Begin(SpriteFlags.AlphaBlend)
     End Sub
     ''' <summary>
     ''' The FRAMES value is used as milliseconds of sleep after Present. A value of 20 alone caps
@@ -907,6 +909,7 @@ Public Class cDX
     ''' </summary>
     Public Sub EndeSynchronisation(ByVal TheFrame As mLANRALIX.FRAMES)
         On Error Resume Next
+        TheSprite.End()
         MYDEVICE.EndScene()
         MYDEVICE.Present()
         System.Windows.Forms.Application.DoEvents()
@@ -1110,8 +1113,8 @@ Public Class cDX
         TheZiel.Height = ZuY + ZuHöhe
         TheQuell.X = VonX
         TheQuell.Y = VonY
-        TheQuell.Width = VonX + VonBreite
-        TheQuell.Height = VonY + VonHöhe
+        TheQuell.Width = VonBreite
+        TheQuell.Height = VonHöhe
         MYDEVICE.StretchRectangle(TheSurface, TheQuell, MYDEVICE.GetBackBuffer(0, 0, BackBufferType.Mono), TheZiel, TextureFilter.Linear)
         TheZiel = Nothing
         TheQuell = Nothing
@@ -1165,8 +1168,8 @@ Public Class cDX
         Center.Y = Höhe / 2
         TheQuell.X = VonX
         TheQuell.Y = VonY
-        TheQuell.Width = VonX + Breite
-        TheQuell.Height = VonY + Höhe
+        TheQuell.Width = Breite
+        TheQuell.Height = Höhe
         TheSprite.Draw(TheTextur, TheQuell, TheZoom, Center, CSng(Rotate / 57.296), TheZiel, -1)
         TheQuell = Nothing
         TheZiel = Nothing
@@ -1208,8 +1211,8 @@ Public Class cDX
         Center.Y = Höhe / 2
         TheQuell.X = VonX
         TheQuell.Y = VonY
-        TheQuell.Width = VonX + Breite
-        TheQuell.Height = VonY + Höhe
+        TheQuell.Width = Breite
+        TheQuell.Height = Höhe
         TheSprite.Draw(SpriteBuffer(Nummer), TheQuell, TheZoom, Center, CSng(Rotate / 57.296), TheZiel, -1)
         TheQuell = Nothing
         TheZiel = Nothing
@@ -1256,7 +1259,7 @@ Public Class cDX
     End Sub
     ''' <summary>
     ''' Characters are lower-cased first, so upper and lower case share a glyph. Glyph order is a to
-    ''' z (0 to 25), then 1 to 9 and 0 (26 to 35), then '.', ' ' and '|'. Any other character draws
+    ''' z (0 to 25), then 1 to 9 and 0 (26 to 35), then '.', ' ', '|' and '-'. Any other character draws
     ''' nothing but still takes its 16 pixels in TextAusgabe.
     ''' </summary>
     Public Sub ZeichenAusgabe(ByVal X As Integer, ByVal Y As Integer, ByVal C As Char)
@@ -1499,8 +1502,8 @@ Public Class cDX
                 TheQuell.Height = FontHöhe
                 KopiereSprite(FontBuffer, X, Y, TheQuell.X, TheQuell.Y, TheQuell.Width, TheQuell.Height, 0)
             Case "-"
-                TheQuell.X = XFontHohl(12)
-                TheQuell.Y = YFontHohl(12)
+                TheQuell.X = XFontHohl(39)
+                TheQuell.Y = YFontHohl(39)
                 TheQuell.Width = FontBreite
                 TheQuell.Height = FontHöhe
                 KopiereSprite(FontBuffer, X, Y, TheQuell.X, TheQuell.Y, TheQuell.Width, TheQuell.Height, 0)
