@@ -93,12 +93,17 @@ Public Class GeometryTests
 End Class
 
 ''' <summary>
-''' Compares to five decimals, for results that pass through sines and cosines.
+''' Compares within a small distance, five decimals unless given, for results that pass through sines and cosines.
 ''' </summary>
 Friend Class Tol
     Implements IEqualityComparer(Of Single)
+    ReadOnly Abstand As Single
+
+    Sub New(Optional ByVal Abstand As Single = 0.00001F)
+        Me.Abstand = Abstand
+    End Sub
     Public Overloads Function Equals(ByVal A As Single, ByVal B As Single) As Boolean Implements IEqualityComparer(Of Single).Equals
-        Return Math.Abs(A - B) < 0.00001F
+        Return Math.Abs(A - B) < Abstand
     End Function
     Public Overloads Function GetHashCode(ByVal A As Single) As Integer Implements IEqualityComparer(Of Single).GetHashCode
         Return 0
