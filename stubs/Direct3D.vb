@@ -94,22 +94,29 @@ Namespace Microsoft.DirectX.Direct3D
     End Class
 
     ''' <summary>
+    ''' What the device owns; Dispose only marks it released.
+    ''' </summary>
+    Public MustInherit Class Resource
+        Implements IDisposable
+        Public Disposed As Boolean
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Disposed = True
+        End Sub
+    End Class
+
+    ''' <summary>
     ''' A texture or surface read from a file, or a back buffer, with its size.
     ''' </summary>
     Public Class Texture
-        Implements IDisposable
+        Inherits Resource
         Public ReadOnly Name As String
         Public ReadOnly Width, Height As Integer
-        Public Disposed As Boolean
 
         Friend Sub New(ByVal Name As String, ByVal Width As Integer, ByVal Height As Integer)
             Me.Name = Name
             Me.Width = Width
             Me.Height = Height
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Disposed = True
         End Sub
     End Class
 
@@ -147,9 +154,8 @@ Namespace Microsoft.DirectX.Direct3D
     ''' Lock hands back the buffer's own array, so what is written into it stays.
     ''' </summary>
     Public Class VertexBuffer
-        Implements IDisposable
+        Inherits Resource
         Public ReadOnly Data As Array
-        Public Disposed As Boolean
 
         Public Sub New(ByVal VertexType As Type, ByVal Anzahl As Integer, ByVal Device As Device, ByVal Usage As Usage, ByVal Format As VertexFormats, ByVal Pool As Pool)
             Data = Array.CreateInstance(VertexType, Anzahl)
@@ -161,14 +167,10 @@ Namespace Microsoft.DirectX.Direct3D
 
         Public Sub Unlock()
         End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Disposed = True
-        End Sub
     End Class
 
     Public Class Device
-        Implements IDisposable
+        Inherits Resource
         Public ReadOnly PresentParameters As PresentParameters
         Public ReadOnly RenderState As New RenderStates
         Public ReadOnly SamplerState() As SamplerStates = {New SamplerStates}
@@ -180,7 +182,6 @@ Namespace Microsoft.DirectX.Direct3D
         Public Material As Material
         Public VertexFormat As VertexFormats
         Public StreamSource As VertexBuffer
-        Public Disposed As Boolean
 
         Public Sub New(ByVal Adapter As Integer, ByVal Type As DeviceType, ByVal Fenster As Control, ByVal Flags As CreateFlags, ByVal Parameters As PresentParameters)
             PresentParameters = Parameters
@@ -235,10 +236,6 @@ Namespace Microsoft.DirectX.Direct3D
         Public Sub StretchRectangle(ByVal Quelle As Surface, ByVal QuellRechteck As Rectangle, ByVal Ziel As Surface, ByVal ZielRechteck As Rectangle, ByVal Filter As TextureFilter)
             If Quelle Is Nothing Then Throw New ArgumentNullException(NameOf(Quelle))
             Record("StretchRectangle", Quelle, QuellRechteck, Ziel, ZielRechteck, Filter)
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Disposed = True
         End Sub
     End Class
 

@@ -32,10 +32,9 @@ Namespace Microsoft.DirectX.Direct3DX
     ''' texture, throws.
     ''' </summary>
     Public Class Sprite
-        Implements IDisposable
+        Inherits Resource
         Private ReadOnly Gerät As Device
         Private Offen As Boolean
-        Public Disposed As Boolean
 
         Public Sub New(ByVal Device As Device)
             Gerät = Device
@@ -54,21 +53,16 @@ Namespace Microsoft.DirectX.Direct3DX
             If Textur Is Nothing Then Throw New ArgumentNullException(NameOf(Textur))
             Gerät.Record("Sprite.Draw", Textur, Quelle, Zoom, Mitte, Drehung, Position, Farbe)
         End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Disposed = True
-        End Sub
     End Class
 
     ''' <summary>
     ''' Keeps the mesh file's bytes; a subset draw is recorded with the world transform it is drawn in.
     ''' </summary>
     Public Class Mesh
-        Implements IDisposable
+        Inherits Resource
         Private ReadOnly Gerät As Device
         Public ReadOnly Name As String
         Public ReadOnly Daten As Byte()
-        Public Disposed As Boolean
 
         Private Sub New(ByVal DateiName As String, ByVal Device As Device)
             Name = DateiName
@@ -82,10 +76,6 @@ Namespace Microsoft.DirectX.Direct3DX
 
         Public Sub DrawSubset(ByVal Subset As Integer)
             Gerät.Record("Mesh.DrawSubset", Me, Subset, Gerät.Transforms(TransformType.World))
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Disposed = True
         End Sub
     End Class
 

@@ -70,6 +70,15 @@ Public Class GeometryTests
         Assert.Equal(5.0F, V(2).X)
     End Sub
 
+    <Fact> Sub SetzeViewCamFormsGiveTheLookOffset()
+        DX.SetzeViewCam(0S, 45S)
+        Assert.Equal({100.0F, 100.0F, 0.0F}, {DX.camViewX, DX.camViewY, DX.camViewZ}, New Tol(0.001F))
+        DX.SetzeViewCam(90S, 0S, True)
+        Assert.Equal({0.0F, 1000.0F, 100.0F}, {DX.camViewX, DX.camViewY, DX.camViewZ}, New Tol(0.001F))
+        DX.SetzeViewCam(1.0F, 2.0F, 3.0F)
+        Assert.Equal({1.0F, 2.0F, 3.0F}, {DX.camViewX, DX.camViewY, DX.camViewZ})
+    End Sub
+
     <Fact> Sub TexturAnimationFollowsTheNumberSequence()
         DX.SetzeTexturAnimation(3, 2, 4, 1)
         Dim Folge As New List(Of Integer)

@@ -94,5 +94,11 @@ Public Class WindowTests
         Dim Auge As New Vector3(DX.camWeltPositionX, 0, DX.camWeltPositionZ)
         Dim Ziel As New Vector3(Auge.X + DX.camViewX, DX.camViewY, Auge.Z + DX.camViewZ)
         Assert.Equal(Matrix.LookAtLH(Auge, Ziel, New Vector3(0, 1, 0)), D.Transforms(TransformType.View))
+        ' Tilting stops at 89 degrees, where the tangent still has a value.
+        Xdotool("keydown Prior")
+        DX.SchaueCam(0, 50, False)
+        DX.SchaueCam(0, 50, False)
+        Xdotool("keyup Prior")
+        Assert.Equal(89S, DX.camRotatedY)
     End Sub
 End Class
