@@ -899,8 +899,6 @@ Public Class cDX
             MaleSky(dreher, droher, OldMode)
         End If
         MYDEVICE.BeginScene()
-        ' Sprites, and with them all text, draw only from here to EndeSynchronisation.
-        TheSprite.Begin(SpriteFlags.AlphaBlend)
     End Sub
     ''' <summary>
     ''' The FRAMES value is used as milliseconds of sleep after Present. A value of 20 alone caps
@@ -909,7 +907,6 @@ Public Class cDX
     ''' </summary>
     Public Sub EndeSynchronisation(ByVal TheFrame As mLANRALIX.FRAMES)
         On Error Resume Next
-        TheSprite.End()
         MYDEVICE.EndScene()
         MYDEVICE.Present()
         System.Windows.Forms.Application.DoEvents()
@@ -1113,8 +1110,8 @@ Public Class cDX
         TheZiel.Height = ZuY + ZuHöhe
         TheQuell.X = VonX
         TheQuell.Y = VonY
-        TheQuell.Width = VonBreite
-        TheQuell.Height = VonHöhe
+        TheQuell.Width = VonX + VonBreite
+        TheQuell.Height = VonY + VonHöhe
         MYDEVICE.StretchRectangle(TheSurface, TheQuell, MYDEVICE.GetBackBuffer(0, 0, BackBufferType.Mono), TheZiel, TextureFilter.Linear)
         TheZiel = Nothing
         TheQuell = Nothing
@@ -1168,8 +1165,8 @@ Public Class cDX
         Center.Y = Höhe / 2
         TheQuell.X = VonX
         TheQuell.Y = VonY
-        TheQuell.Width = Breite
-        TheQuell.Height = Höhe
+        TheQuell.Width = VonX + Breite
+        TheQuell.Height = VonY + Höhe
         TheSprite.Draw(TheTextur, TheQuell, TheZoom, Center, CSng(Rotate / 57.296), TheZiel, -1)
         TheQuell = Nothing
         TheZiel = Nothing
@@ -1211,8 +1208,8 @@ Public Class cDX
         Center.Y = Höhe / 2
         TheQuell.X = VonX
         TheQuell.Y = VonY
-        TheQuell.Width = Breite
-        TheQuell.Height = Höhe
+        TheQuell.Width = VonX + Breite
+        TheQuell.Height = VonY + Höhe
         TheSprite.Draw(SpriteBuffer(Nummer), TheQuell, TheZoom, Center, CSng(Rotate / 57.296), TheZiel, -1)
         TheQuell = Nothing
         TheZiel = Nothing

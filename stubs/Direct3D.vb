@@ -179,6 +179,7 @@ Namespace Microsoft.DirectX.Direct3D
         Public ReadOnly Transforms As New Dictionary(Of TransformType, Matrix)
         Public ReadOnly Calls As New List(Of Object())
         Public Viewport As Viewport
+        Public InScene As Boolean
         Public Material As Material
         Public VertexFormat As VertexFormats
         Public StreamSource As VertexBuffer
@@ -203,10 +204,12 @@ Namespace Microsoft.DirectX.Direct3D
 
         Public Sub BeginScene()
             Record("BeginScene")
+            InScene = True
         End Sub
 
         Public Sub EndScene()
             Record("EndScene")
+            InScene = False
         End Sub
 
         Public Sub Present()
@@ -233,10 +236,18 @@ Namespace Microsoft.DirectX.Direct3D
             Return New Surface(PresentParameters.BackBufferWidth, PresentParameters.BackBufferHeight)
         End Function
 
+        ''' <summary>
+        ''' Each rectangle is handed on as Direct3D's RECT: X, Y, Width, Height stand for left, top,
+        ''' right, bottom; the cut-out that it names is recorded.
+        ''' </summary>
         Public Sub StretchRectangle(ByVal Quelle As Surface, ByVal QuellRechteck As Rectangle, ByVal Ziel As Surface, ByVal ZielRechteck As Rectangle, ByVal Filter As TextureFilter)
             If Quelle Is Nothing Then Throw New ArgumentNullException(NameOf(Quelle))
-            Record("StretchRectangle", Quelle, QuellRechteck, Ziel, ZielRechteck, Filter)
+            Record("StretchRectangle", Quelle, Rect(QuellRechteck), Ziel, Rect(ZielRechteck), Filter)
         End Sub
+
+        Friend Shared Function Rect(ByVal R As Rectangle) As Rectangle
+            Return Rectangle.FromLTRB(R.X, R.Y, R.Width, R.Height)
+        End Function
     End Class
 
 End Namespace

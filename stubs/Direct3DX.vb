@@ -8,7 +8,6 @@ Imports Microsoft.DirectX.Direct3D
 
 Namespace Microsoft.DirectX.Direct3DX
 
-    Public Enum SpriteFlags : AlphaBlend : End Enum
     Public Enum MeshFlags : Managed : End Enum
 
     Public Class TextureLoader
@@ -28,30 +27,21 @@ Namespace Microsoft.DirectX.Direct3DX
     End Class
 
     ''' <summary>
-    ''' Draws only between Begin and End, as the real helper does; a draw outside them, or of no
-    ''' texture, throws.
+    ''' Draws only inside the device's scene, between BeginScene and EndScene; a draw outside it, or
+    ''' of no texture, throws. The cut-out is read as Direct3D's RECT (left, top, right, bottom).
     ''' </summary>
     Public Class Sprite
         Inherits Resource
         Private ReadOnly Gerät As Device
-        Private Offen As Boolean
 
         Public Sub New(ByVal Device As Device)
             Gerät = Device
         End Sub
 
-        Public Sub Begin(ByVal Flags As SpriteFlags)
-            Offen = True
-        End Sub
-
-        Public Sub [End]()
-            Offen = False
-        End Sub
-
         Public Sub Draw(ByVal Textur As Texture, ByVal Quelle As Rectangle, ByVal Zoom As Vector2, ByVal Mitte As Vector2, ByVal Drehung As Single, ByVal Position As Vector2, ByVal Farbe As Integer)
-            If Not Offen Then Throw New InvalidOperationException("Sprite.Draw outside Begin and End")
+            If Not Gerät.InScene Then Throw New InvalidOperationException("Sprite.Draw outside BeginScene and EndScene")
             If Textur Is Nothing Then Throw New ArgumentNullException(NameOf(Textur))
-            Gerät.Record("Sprite.Draw", Textur, Quelle, Zoom, Mitte, Drehung, Position, Farbe)
+            Gerät.Record("Sprite.Draw", Textur, Device.Rect(Quelle), Zoom, Mitte, Drehung, Position, Farbe)
         End Sub
     End Class
 
