@@ -503,7 +503,7 @@ Public Class cDX
     End Sub
     ''' <summary>
     ''' Modus = False loads at the file's own size and format. True scales to BreiteTextur x
-    ''' HöheTextur in A8R8G8B8 with linear filtering, and texels matching the colour key become
+    ''' HöheTextur in A8R8G8B8 with linear filtering, and black texels (the colour key) become
     ''' transparent. A failed load is skipped, so the slot keeps whatever texture it held before.
     ''' Slots 0 to 255 cover every Byte, and slot 0 holds the default texture from Aktiviere.
     ''' </summary>
@@ -512,7 +512,7 @@ Public Class cDX
         If Modus = False Then
             TexturBuffer(Nummer) = TextureLoader.FromFile(MYDEVICE, DateiName)
         Else
-            TexturBuffer(Nummer) = TextureLoader.FromFile(MYDEVICE, DateiName, BreiteTextur, HöheTextur, 0, 0, Microsoft.DirectX.Direct3D.Format.A8R8G8B8, Pool.Default, Microsoft.DirectX.Direct3D.Filter.Linear, Microsoft.DirectX.Direct3D.Filter.None, Color.FromArgb(128, 0, 0, 0).ToArgb)
+            TexturBuffer(Nummer) = TextureLoader.FromFile(MYDEVICE, DateiName, BreiteTextur, HöheTextur, 0, 0, Microsoft.DirectX.Direct3D.Format.A8R8G8B8, Pool.Default, Microsoft.DirectX.Direct3D.Filter.Linear, Microsoft.DirectX.Direct3D.Filter.None, Color.FromArgb(255, 0, 0, 0).ToArgb)
         End If
     End Sub
     ''' <summary>
@@ -1112,7 +1112,9 @@ Public Class cDX
         TheQuell.Y = VonY
         TheQuell.Width = VonX + VonBreite
         TheQuell.Height = VonY + VonHöhe
-        MYDEVICE.StretchRectangle(TheSurface, TheQuell, MYDEVICE.GetBackBuffer(0, 0, BackBufferType.Mono), TheZiel, TextureFilter.Linear)
+        Dim TheBack As Surface = MYDEVICE.GetBackBuffer(0, 0, BackBufferType.Mono)
+        MYDEVICE.StretchRectangle(TheSurface, TheQuell, TheBack, TheZiel, TextureFilter.Linear)
+        TheBack.Dispose()
         TheZiel = Nothing
         TheQuell = Nothing
     End Sub
@@ -1252,6 +1254,7 @@ Public Class cDX
     End Sub
     Public Sub LöscheZeichensatz()
         On Error Resume Next
+        FontBuffer.Dispose()
         FontBuffer = Nothing
     End Sub
     ''' <summary>
