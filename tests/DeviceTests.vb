@@ -1,5 +1,4 @@
-' Jobs 4, 5, 8, 9, 11, 12, 13, 15, 16, 17 and 19: cDX on a device made by Aktiviere, read back
-' from the Direct3D stand-in.
+' cDX on a device made by Aktiviere, read back from the Direct3D stand-in.
 Imports System.IO
 Imports System.Reflection
 Imports Microsoft.DirectX

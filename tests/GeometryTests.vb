@@ -1,4 +1,4 @@
-' Jobs 6, 7, 10 and 18: the parts of cDX that need no device.
+' The parts of cDX that need no device.
 Public Class GeometryTests
     ReadOnly DX As New cDX
 

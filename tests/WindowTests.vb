@@ -1,4 +1,4 @@
-' Jobs 1, 2, 3 and 14: the windows and the keyboard camera, under X (xvfb-run) with the user32
+' The windows and the keyboard camera, under X (xvfb-run) with the user32
 ' stand-in; xdotool presses keys and moves the mouse as a player would.
 Imports Microsoft.DirectX
 Imports Microsoft.DirectX.Direct3D
