@@ -100,10 +100,6 @@ Public Class cDX
         Vertices(Nummer + 2).Tv = TV3
         ' The buffer must be unlocked before the device can draw from it.
         VertexBuffer(BufferNummer).Unlock()
-        Vertices = Nothing
-        v1 = Nothing
-        v2 = Nothing
-        v3 = Nothing
     End Sub
     ''' <summary>
     ''' Writes three vertices at Start to Start + 2 of Vertex, all with one shared face normal.
@@ -446,13 +442,10 @@ Public Class cDX
         VertexBuffer(BufferNummer).Unlock()
     End Sub
     Private Function DreheVertex(ByVal MODE As mLANRALIX.ROTATEMODE, ByVal Mittelpunkt As mLANRALIX.D3DVECTOR, ByVal Winkel As Short, ByVal VertexIn As mLANRALIX.D3DVERTEX) As mLANRALIX.D3DVERTEX
-        Dim vertexIn2 As mLANRALIX.D3DVERTEX
         Dim VertexOut As mLANRALIX.D3DVERTEX
         VertexOut = VertexIn
-        vertexIn2 = VertexIn
         RMAT = Matrix.Identity
         PMAT = Matrix.Identity
-        DMAT = Matrix.Identity
         ' Winkel is in whole degrees, and dividing by 57.29577951308232 (180 / pi) turns it into
         ' radians, so 90 becomes about 1.5708. Only one of the three modes applies per call.
         If MODE = mLANRALIX.ROTATEMODE.ROTATE_X Then RMAT = Matrix.RotationX(Winkel / 57.29577951308232#)
@@ -470,34 +463,27 @@ Public Class cDX
         DMAT = Matrix.Multiply(PMAT, RMAT)
         ' Only the position is taken from the result. Normal and texture coordinates are carried
         ' over from VertexIn unchanged.
-        vertexIn2.X = DMAT.M41
-        vertexIn2.Y = DMAT.M42
-        vertexIn2.Z = DMAT.M43
-        VertexOut = vertexIn2
-        vertexIn2 = Nothing
+        VertexOut.X = DMAT.M41
+        VertexOut.Y = DMAT.M42
+        VertexOut.Z = DMAT.M43
         Return VertexOut
     End Function
     Public Sub DreheVertexBuffer(ByVal Mittelpunkt As mLANRALIX.D3DVECTOR, ByVal WinkelX As Short, ByVal WinkelY As Short, ByVal WinkelZ As Short, ByVal Anzahl As Integer, ByRef ArrayBuffer() As mLANRALIX.D3DVERTEX)
-        Dim i As Integer, _vertex As mLANRALIX.D3DVERTEX
+        Dim i As Integer
         ' Rotations run in the fixed order X, then Y, then Z, each on the result of the one
         ' before. Swapping the order gives a different result when angles are combined. An angle
         ' of zero skips its step. Only the first Anzahl entries are touched, and the array is
         ' changed in place.
         For i = 0 To Anzahl - 1
-            _vertex = ArrayBuffer(i)
             If WinkelX <> 0 Then
-                _vertex = DreheVertex(mLANRALIX.ROTATEMODE.ROTATE_X, Mittelpunkt, WinkelX, ArrayBuffer(i))
-                ArrayBuffer(i) = _vertex
+                ArrayBuffer(i) = DreheVertex(mLANRALIX.ROTATEMODE.ROTATE_X, Mittelpunkt, WinkelX, ArrayBuffer(i))
             End If
             If WinkelY <> 0 Then
-                _vertex = DreheVertex(mLANRALIX.ROTATEMODE.ROTATE_Y, Mittelpunkt, WinkelY, ArrayBuffer(i))
-                ArrayBuffer(i) = _vertex
+                ArrayBuffer(i) = DreheVertex(mLANRALIX.ROTATEMODE.ROTATE_Y, Mittelpunkt, WinkelY, ArrayBuffer(i))
             End If
             If WinkelZ <> 0 Then
-                _vertex = DreheVertex(mLANRALIX.ROTATEMODE.ROTATE_Z, Mittelpunkt, WinkelZ, ArrayBuffer(i))
-                ArrayBuffer(i) = _vertex
+                ArrayBuffer(i) = DreheVertex(mLANRALIX.ROTATEMODE.ROTATE_Z, Mittelpunkt, WinkelZ, ArrayBuffer(i))
             End If
-            ArrayBuffer(i) = _vertex
         Next
 
     End Sub
@@ -558,20 +544,14 @@ Public Class cDX
     ''' Direct3D ignores position for this light type.
     ''' </summary>
     Public Sub ErstelleDurationLicht(ByVal Nummer As Byte, ByVal XR As Single, ByVal YR As Single, ByVal ZR As Single, ByVal Farbe As System.Drawing.Color)
-        Dim x As Single
-        Dim Y As Single
-        Dim Z As Single
-        x = (XR)
-        Y = (YR)
-        Z = (ZR)
         LightBuffer(Nummer) = New Microsoft.DirectX.Direct3D.Light()
         LightBuffer(Nummer).Type = LightType.Directional              'Setzt Lichtmodus auf Duration
         LightBuffer(Nummer).Ambient = Farbe
         LightBuffer(Nummer).Diffuse = Farbe
         LightBuffer(Nummer).Specular = Farbe
-        LightBuffer(Nummer).XDirection = x                                          'GIBT DIE ABSTRAHLDIREKTION AN
-        LightBuffer(Nummer).YDirection = Y
-        LightBuffer(Nummer).ZDirection = Z
+        LightBuffer(Nummer).XDirection = XR                                         'GIBT DIE ABSTRAHLDIREKTION AN
+        LightBuffer(Nummer).YDirection = YR
+        LightBuffer(Nummer).ZDirection = ZR
     End Sub
     ''' <summary>
     ''' Attenuation 0, 1, 0 makes brightness fall as 1 / d, so at distance 4 the light gives a
@@ -601,10 +581,6 @@ Public Class cDX
     ''' outer cone.
     ''' </summary>
     Public Sub ErstelleSpotLicht(ByVal Nummer As Byte, ByVal X As Single, ByVal Y As Single, ByVal Z As Single, ByVal XR As Single, ByVal YR As Single, ByVal ZR As Single, ByVal KA As Integer, ByVal KI As Integer, ByVal Farbe As System.Drawing.Color, ByVal Weite As Single)
-        Dim x1 As Single, y1 As Single, z1 As Single
-        x1 = (XR)
-        y1 = (YR)
-        z1 = (ZR)
         LightBuffer(Nummer) = New Microsoft.DirectX.Direct3D.Light()
         LightBuffer(Nummer).Type = LightType.Spot
         LightBuffer(Nummer).Ambient = Farbe
@@ -619,9 +595,9 @@ Public Class cDX
         LightBuffer(Nummer).XPosition = X
         LightBuffer(Nummer).YPosition = Y
         LightBuffer(Nummer).ZPosition = Z
-        LightBuffer(Nummer).XDirection = x1                                          'GIBT DIE ABSTRAHLDIREKTION AN
-        LightBuffer(Nummer).YDirection = y1
-        LightBuffer(Nummer).ZDirection = z1
+        LightBuffer(Nummer).XDirection = XR                                         'GIBT DIE ABSTRAHLDIREKTION AN
+        LightBuffer(Nummer).YDirection = YR
+        LightBuffer(Nummer).ZDirection = ZR
         LightBuffer(Nummer).OuterConeAngle = CSng(KA / 57.296)
         LightBuffer(Nummer).InnerConeAngle = CSng(KI / 57.296)
         LightBuffer(Nummer).Falloff = 1
@@ -821,12 +797,8 @@ Public Class cDX
         v3.X = 0.0F
         v3.Y = 1.0F
         v3.Z = 0.0F
-        matView = Matrix.Identity
         matView = Matrix.LookAtLH(v1, v2, v3)
         MYDEVICE.SetTransform(TransformType.View, matView)
-        v1 = Nothing
-        v2 = Nothing
-        v3 = Nothing
     End Sub
     Public Sub SetzeViewCam(ByVal RollX As Short, ByVal RollY As Short)
         ' The horizontal part of the look offset always has length 100 and the height is 100 *
@@ -990,19 +962,14 @@ Public Class cDX
         MYDEVICE.Material = TexturMaterial(0)
 
         ' Matrix bauen und aktivieren
-        matWorld = New Matrix
-        matProj = New Matrix
-        matView = New Matrix
         matWorld = Matrix.Identity
         MYDEVICE.SetTransform(TransformType.World, matWorld) ' Matrix aktivieren
-        matProj = Matrix.Identity
         ' 0.7853982 is pi / 4, a 45 degree vertical field of view. The aspect ratio is fixed at
         ' 4:3 whatever the picture box size. Geometry closer than 0.01 or farther than 10 units is
         ' clipped.
         matProj = Matrix.PerspectiveFovLH(0.7853982F, _
         1.3333334F, 0.01F, 10.0F)
         MYDEVICE.SetTransform(TransformType.Projection, matProj)
-        matView = Matrix.Identity
 
         ' This starting view looks from (0, 0.1, 0.1) at the origin until BerechneCam replaces it.
         Dim Auge As New Vector3(0.0F, 0.1F, 0.1F)
@@ -1079,9 +1046,7 @@ Public Class cDX
     ''' example with SetzeTextur.
     ''' </summary>
     Public Function SetTexturFromAnimation(ByVal AnimationNummer As Byte) As Integer
-        Dim ret As Integer
-        ret = TexturAnimationBuffer(AnimationNummer)
-        SetTexturFromAnimation = ret
+        Return TexturAnimationBuffer(AnimationNummer)
     End Function
     ''' <summary>
     ''' The bitmap is copied into a device surface and then released. A failed load leaves the
@@ -1093,7 +1058,6 @@ Public Class cDX
         ImageOne = New Bitmap(DateiName)
         TheSurface = New Surface(MYDEVICE, ImageOne, Pool.Default)
         ImageOne.Dispose()
-        ImageOne = Nothing
     End Sub
     Public Sub LöscheSkyBild()
         On Error Resume Next
@@ -1115,8 +1079,6 @@ Public Class cDX
         Dim TheBack As Surface = MYDEVICE.GetBackBuffer(0, 0, BackBufferType.Mono)
         MYDEVICE.StretchRectangle(TheSurface, TheQuell, TheBack, TheZiel, TextureFilter.Linear)
         TheBack.Dispose()
-        TheZiel = Nothing
-        TheQuell = Nothing
     End Sub
     ''' <summary>
     ''' Heading V sets the horizontal source offset to 360 - V and tilt H sets the vertical offset,
@@ -1170,10 +1132,6 @@ Public Class cDX
         TheQuell.Width = VonX + Breite
         TheQuell.Height = VonY + Höhe
         TheSprite.Draw(TheTextur, TheQuell, TheZoom, Center, CSng(Rotate / 57.296), TheZiel, -1)
-        TheQuell = Nothing
-        TheZiel = Nothing
-        TheZoom = Nothing
-        Center = Nothing
     End Sub
     ''' <summary>
     ''' Modus = True scales to BreiteSprite x HöheSprite, and black pixels become transparent. A
@@ -1213,10 +1171,6 @@ Public Class cDX
         TheQuell.Width = VonX + Breite
         TheQuell.Height = VonY + Höhe
         TheSprite.Draw(SpriteBuffer(Nummer), TheQuell, TheZoom, Center, CSng(Rotate / 57.296), TheZiel, -1)
-        TheQuell = Nothing
-        TheZiel = Nothing
-        TheZoom = Nothing
-        Center = Nothing
     End Sub
     '###### Zeichensatz Funktionen
     Private Sub InitFont()
@@ -1515,13 +1469,11 @@ Public Class cDX
     ''' 320 - 40 = 280. Text longer than 32767 characters overflows the Int16 length.
     ''' </summary>
     Public Sub TextAusgabe(ByVal X As Integer, ByVal Y As Integer, ByVal Text As String, ByVal Center As Boolean)
-        Dim x1 As Integer
         Dim Index As Char
         Dim i As Int16
         Dim Len1 As Int16
         Len1 = Len(Text)
-        If Center = True Then x1 = mLANRALIX.mSchirmBreite / 2 - (Len1 * 16) / 2 Else x1 = X
-        X = x1
+        If Center = True Then X = mLANRALIX.mSchirmBreite / 2 - (Len1 * 16) / 2
         For i = 1 To Len1
             Index = Mid(Text, i, 1)
             ZeichenAusgabe(X, Y, Index)
@@ -1543,9 +1495,8 @@ Public Class cDX
         If Asci = 8 Then
             If Len(FontBackup) > 0 Then FontBackup = Microsoft.VisualBasic.Left(FontBackup, Len(FontBackup) - 1)
         End If
-        Asci = 0
         TextAusgabe(X, Y, FontBackup, Center)
-        Return (FontBackup)
+        Return FontBackup
     End Function
     '###### Collision Funktionen
     Public Function VektorCollision(ByVal Min As mLANRALIX.D3DVECTOR, ByVal Max As mLANRALIX.D3DVECTOR, ByVal Self As mLANRALIX.D3DVECTOR) As Boolean
@@ -1696,11 +1647,6 @@ Public Class cDX
     ''' how many lights can be on at once.
     ''' </summary>
     Public Function LeseAnzahlLichter() As Integer
-        Dim Arg As Caps
-        Arg = Manager.GetDeviceCaps(0, DeviceType.Hardware)
-        Dim ret As Integer
-        ret = Arg.MaxActiveLights
-        Arg = Nothing
-        Return ret
+        Return Manager.GetDeviceCaps(0, DeviceType.Hardware).MaxActiveLights
     End Function
 End Class
