@@ -37,8 +37,8 @@ Public Class cDX
     Dim TexturAnimationEnde(4) As Integer
     Dim TexturAnimationZaehler(4) As Integer
     'CAM
-    Dim dreher As Int16
-    Dim droher As Int16
+    Dim Drehung As Int16
+    Dim Neigung As Int16
     Dim WeltPositionX As Single
     Dim WeltPositionY As Single
     Dim WeltPositionZ As Single
@@ -697,18 +697,18 @@ Public Class cDX
         Taste = GetTaste(100) Or GetTaste(37)
         If Taste = True Then
 
-            dreher = dreher + SpeedR
+            Drehung = Drehung + SpeedR
             ' Keeps the heading within SpeedR to 360 degrees. With SpeedR 5, 355 plus 5 gives 360,
             ' which is above 355 and restarts at 5. Turning the other way, 5 minus 5 gives 0,
             ' which is below 5 and jumps to 360.
-            If dreher > 360 - SpeedR Then dreher = SpeedR
+            If Drehung > 360 - SpeedR Then Drehung = SpeedR
 
         End If
         Taste = GetTaste(102) Or GetTaste(39)
         If Taste = True Then
 
-            dreher = dreher - SpeedR
-            If dreher < SpeedR Then dreher = 360
+            Drehung = Drehung - SpeedR
+            If Drehung < SpeedR Then Drehung = 360
 
         End If
 
@@ -717,14 +717,14 @@ Public Class cDX
             ' In OldMode the tilt runs from 0 to 180 with 90 as level, which is the value the
             ' reset key sets. Otherwise 0 is level.
             If OldMode = True Then
-                If droher > 0 Then droher = droher - SpeedR
+                If Neigung > 0 Then Neigung = Neigung - SpeedR
             Else
                 ' The tilt stops at 89 and -89 because the two-argument SetzeViewCam takes the
                 ' tangent, which has no finite value at 90 degrees. tan 89 degrees is about 57.3,
                 ' so the look offset then rises to about 5729.
-                If droher <= 90 Then
-                    droher = droher + SpeedR
-                    If droher >= 90 Then droher = 89
+                If Neigung <= 90 Then
+                    Neigung = Neigung + SpeedR
+                    If Neigung >= 90 Then Neigung = 89
                 End If
             End If
         End If
@@ -732,11 +732,11 @@ Public Class cDX
         Taste = GetTaste(97) Or GetTaste(34)
         If Taste = True Then
             If OldMode = True Then
-                If droher < 180 Then droher = droher + SpeedR
+                If Neigung < 180 Then Neigung = Neigung + SpeedR
             Else
-                If droher >= -90 Then
-                    droher = droher - SpeedR
-                    If droher <= -90 Then droher = -89
+                If Neigung >= -90 Then
+                    Neigung = Neigung - SpeedR
+                    If Neigung <= -90 Then Neigung = -89
                 End If
             End If
         End If
@@ -745,12 +745,12 @@ Public Class cDX
         Taste = GetTaste(101) Or GetTaste(67)
         If Taste = True Then
             If OldMode = True Then
-                droher = 90
+                Neigung = 90
             Else
-                droher = 0
+                Neigung = 0
             End If
         End If
-        SetzeViewCam(dreher, droher)
+        SetzeViewCam(Drehung, Neigung)
         Taste = GetTaste(105) Or GetTaste(65)
         If Taste = True Then
 
@@ -768,14 +768,14 @@ Public Class cDX
         Taste = GetTaste(104) Or GetTaste(38)
         If Taste = True Then
 
-            SpielerVorwärts(dreher, SpeedM)
+            SpielerVorwärts(Drehung, SpeedM)
 
         End If
 
         Taste = GetTaste(98) Or GetTaste(40)
         If Taste = True Then
 
-            SpielerRückwärts(dreher, SpeedM)
+            SpielerRückwärts(Drehung, SpeedM)
 
         End If
     End Sub
@@ -868,7 +868,7 @@ Public Class cDX
         On Error Resume Next
         MYDEVICE.Clear(ClearFlags.Target Or ClearFlags.ZBuffer, Color.Black, 1.0F, 0)
         If TheMode = True Then
-            MaleSky(dreher, droher, OldMode)
+            MaleSky(Drehung, Neigung, OldMode)
         End If
         MYDEVICE.BeginScene()
     End Sub
@@ -1217,10 +1217,10 @@ Public Class cDX
     ''' nothing but still takes its 16 pixels in TextAusgabe.
     ''' </summary>
     Public Sub ZeichenAusgabe(ByVal X As Integer, ByVal Y As Integer, ByVal C As Char)
-        Dim TheQA As Char
+        Dim TheZeichen As Char
         Dim TheQuell As Rectangle
-        TheQA = StrConv(C, VbStrConv.Lowercase)
-        Select Case TheQA
+        TheZeichen = StrConv(C, VbStrConv.Lowercase)
+        Select Case TheZeichen
             Case "a"
                 TheQuell.X = XFontHohl(0)
                 TheQuell.Y = YFontHohl(0)
@@ -1469,14 +1469,14 @@ Public Class cDX
     ''' 320 - 40 = 280. Text longer than 32767 characters overflows the Int16 length.
     ''' </summary>
     Public Sub TextAusgabe(ByVal X As Integer, ByVal Y As Integer, ByVal Text As String, ByVal Center As Boolean)
-        Dim Index As Char
+        Dim Zeichen As Char
         Dim i As Int16
-        Dim Len1 As Int16
-        Len1 = Len(Text)
-        If Center = True Then X = mLANRALIX.mSchirmBreite / 2 - (Len1 * 16) / 2
-        For i = 1 To Len1
-            Index = Mid(Text, i, 1)
-            ZeichenAusgabe(X, Y, Index)
+        Dim Länge As Int16
+        Länge = Len(Text)
+        If Center = True Then X = mLANRALIX.mSchirmBreite / 2 - (Länge * 16) / 2
+        For i = 1 To Länge
+            Zeichen = Mid(Text, i, 1)
+            ZeichenAusgabe(X, Y, Zeichen)
             X = X + 16
         Next i
     End Sub
@@ -1516,13 +1516,13 @@ Public Class cDX
         End If
     End Function
     Public Function KugelCollision(ByVal U As mLANRALIX.D3DVECTOR, ByVal V As mLANRALIX.D3DVECTOR, ByVal R As Single) As Boolean
-        Dim D As Single, _D As Vector3
-        _D.X = (U.X - V.X)
-        _D.Y = (U.Y - V.Y)
-        _D.Z = (U.Z - V.Z)
+        Dim D As Single, Differenz As Vector3
+        Differenz.X = U.X - V.X
+        Differenz.Y = U.Y - V.Y
+        Differenz.Z = U.Z - V.Z
         ' D is the squared distance and is compared with R as given, so R works in squared units.
         ' Points 3 apart (D = 9) collide only for R of 9 or more.
-        D = (_D.X * _D.X + _D.Y * _D.Y + _D.Z * _D.Z)
+        D = Differenz.X * Differenz.X + Differenz.Y * Differenz.Y + Differenz.Z * Differenz.Z
         If D <= R Then KugelCollision = True Else KugelCollision = False
 
     End Function
@@ -1613,18 +1613,18 @@ Public Class cDX
     End Property
     Public Property camRotatedX() As Int16
         Get
-            camRotatedX = dreher
+            camRotatedX = Drehung
         End Get
         Set(ByVal value As Int16)
-            dreher = value
+            Drehung = value
         End Set
     End Property
     Public Property camRotatedY() As Int16
         Get
-            camRotatedY = droher
+            camRotatedY = Neigung
         End Get
         Set(ByVal value As Int16)
-            droher = value
+            Neigung = value
         End Set
     End Property
     Public ReadOnly Property camViewX() As Single
