@@ -1501,12 +1501,12 @@ Public Class cDX
     '###### Collision Funktionen
     Public Function VektorCollision(ByVal Min As mLANRALIX.D3DVECTOR, ByVal Max As mLANRALIX.D3DVECTOR, ByVal Self As mLANRALIX.D3DVECTOR) As Boolean
         VektorCollision = False
-        If Self.X > Min.X - 0.1F Then
-            If Self.X < Max.X + 0.1F Then
-                If Self.Y > Min.Y - 0.1F Then
-                    If Self.Y < Max.Y + 0.1F Then
-                        If Self.Z > Min.Z - 0.1F Then
-                            If Self.Z < Max.Z + 0.1F Then
+        If Self.X > Min.X - mLANRALIX.COLDicke Then
+            If Self.X < Max.X + mLANRALIX.COLDicke Then
+                If Self.Y > Min.Y - mLANRALIX.COLDicke Then
+                    If Self.Y < Max.Y + mLANRALIX.COLDicke Then
+                        If Self.Z > Min.Z - mLANRALIX.COLDicke Then
+                            If Self.Z < Max.Z + mLANRALIX.COLDicke Then
                                 VektorCollision = True
                             End If
                         End If
