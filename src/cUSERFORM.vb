@@ -49,7 +49,6 @@ Public Class cUSERFORM
 
     Private Sub cUSERFORM_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
         ' Holds only the last typed character; earlier ones are overwritten.
-        KeyAsciCode = ControlChars.NullChar
         KeyAsciCode = e.KeyChar
     End Sub
 
